@@ -39,6 +39,7 @@ Partial Public Class FrmMain
         Dim a, b As Integer
 
         LogPut("SIZE", False)
+        Me.Size = New Size(My.Settings.fWidth, My.Settings.fHeight)
 
         LogPut("INITCB", False)
         InitCb()

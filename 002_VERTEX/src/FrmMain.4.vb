@@ -213,7 +213,7 @@ Partial Public Class FrmMain
                     dg("cRID_U", r).Value = Nz(sdr("RID_U"))
                     dg("cJo", r).Value = JoNm(Nz(sdr("jocd")))
                     dg("cRNum", r).Value = Nz(sdr("racenum"))
-                    dg("cSD", r).Value = JoNm(Nz(sdr("SD")))
+                    dg("cSD", r).Value = sdNm(Nz(sdr("SD")))
                     dg("cEW", r).Value = JoNm(Nz(sdr("EW")))
                     dg("cWBan", r).Value = Nz(sdr("WBan"))
                     dg("cWBan", r).Style.BackColor = wkColorB(Nz(sdr("WBan")))

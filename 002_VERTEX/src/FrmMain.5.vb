@@ -572,7 +572,7 @@ LP:
         End If
         'ダウンロードするファイルのURI
         Dim Uri As String, Usr As String, Pass As String
-        Uri = "ftp://files.example/www/"
+        Uri = My.Settings.FtpUri
         Usr = "FTP_USER_PLACEHOLDER"
         Pass = "FTP_PASSWORD_PLACEHOLDER"
         Dim ftpuri As Uri
