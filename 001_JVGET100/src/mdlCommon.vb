@@ -77,7 +77,26 @@ Module mdlCommon
     End Sub
 
 
+    ''' <summary>
+    ''' Records the database folder and the first and last race date held in race_o under the
+    ''' DBInfo key.
+    ''' </summary>
     Private Sub SetDbInfo()
+        PutReg("DBInfo", "DBPath", DBPath())
+        If OpenDB("BaseDb", True) = False Then
+            LogPut("SetDbInfo " & gErrMsg, True)
+            Exit Sub
+        End If
+        Using cmd As New SQLiteCommand(aDB)
+            cmd.CommandText = "select min(substr(rid,1,8)) as ramin,max(substr(rid,1,8)) as ramax from race_o"
+            Dim rd As SQLiteDataReader = cmd.ExecuteReader
+            If rd.Read Then
+                PutReg("DBInfo", "RAMin", Nz(rd!ramin))
+                PutReg("DBInfo", "RAMax", Nz(rd!ramax))
+            End If
+            rd.Close()
+        End Using
+        CloseDB()
     End Sub
     Public Sub InitSL()
         Dim rd As SQLiteDataReader
@@ -229,6 +248,12 @@ Module mdlCommon
     End Function
 
     Public Sub LogPut(ByVal msg As String, Optional ByVal ErrF As Boolean = False)
+        Try
+            Using sw As New StreamWriter(AppPath() & "\" & APNAME & ".log", True)
+                sw.WriteLine(Now.ToString("yyyy/MM/dd HH:mm:ss") & IIf(ErrF, " [ERR] ", " ").ToString & msg)
+            End Using
+        Catch ex As Exception
+        End Try
     End Sub
 
     Public Function OpenDB(Optional ByVal DBName As String = "", Optional ByVal ROnly As Boolean = False) As Boolean

@@ -54,6 +54,7 @@ Namespace AxJVDTLabLib
             If lsFiles.Count = 0 Then Return -1
             readcount = lsFiles.Count
             downloadcount = lsFiles.Count
+            lastfiletimestamp = ""
             For Each f As String In lsFiles
                 Dim ts As String = Path.GetFileName(f).Substring(0, 14)
                 If String.CompareOrdinal(ts, lastfiletimestamp) > 0 Then lastfiletimestamp = ts
