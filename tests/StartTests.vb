@@ -23,6 +23,10 @@ Public Class StartTests
         Dim p As Process = app.Start("VERTEX.exe", "")
         Try
             Assert.True(AppFolder.WaitWindow(p, "VERTEX", 60), "no window")
+            For i As Integer = 1 To 60
+                If app.ReadLog("VERTEX").Contains("CBCHECK") Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
             Assert.False(p.HasExited)
             Assert.Contains("CBCHECK", app.ReadLog("VERTEX"))
         Finally
