@@ -37,10 +37,11 @@ Module mdlCommon
 
     Sub Main()
         Application.EnableVisualStyles()
-        ' A fresh user settings file starts with IsUpdated at 0, so Upgrade copies the previous
-        ' version's values in once. The flag is then saved as 1 so later starts skip the copy.
+        ' A fresh user settings file starts with IsUpdated at 0, so Reset writes the defaults in
+        ' once (Mono has no previous version to upgrade from: its Upgrade saves every value blank).
+        ' The flag is then saved as 1 so later starts skip this.
         If My.Settings.IsUpdated = 0 Then
-            My.Settings.Upgrade()
+            My.Settings.Reset()
             My.Settings.IsUpdated = 1
             My.Settings.Save()
         End If
