@@ -678,7 +678,7 @@ Public Class FrmMain
                                         cmd.CommandText = "delete from race_o where RID='" & RID & "'"
                                         cmd.ExecuteNonQuery()
                                     Case "2", "3", "4", "5", "7", "6", "A", "B"
-                                        cmd.CommandText = "update race_o set ijocd='" & DataNo & "',lv1=null,lv2=null"
+                                        cmd.CommandText = "update race_o set ijocd='" & DataNo & "',lv1=null,lv2=null where rid='" & RID & "'"
                                         cmd.ExecuteNonQuery()
 
                                 End Select
