@@ -32,7 +32,8 @@ Namespace AxJVDTLabLib
 
         ''' <summary>
         ''' Serves, in name order, the files of every 4-letter id in dataspec whose names start with
-        ''' a timestamp later than fromtime. -1 when none qualifies, -211 when JVLINK_DATA is no folder.
+        ''' a timestamp later than fromtime, and gives the latest of their timestamps (fromtime when
+        ''' none). -1 when none qualifies, -211 when JVLINK_DATA is no folder.
         ''' </summary>
         Public Function JVOpen(ByVal dataspec As String, ByVal fromtime As String, ByVal [option] As Integer, ByRef readcount As Integer, ByRef downloadcount As Integer, ByRef lastfiletimestamp As String) As Integer
             JVClose()
@@ -51,10 +52,11 @@ Namespace AxJVDTLabLib
                 names.Sort(Function(a, b) String.CompareOrdinal(Path.GetFileName(a), Path.GetFileName(b)))
                 lsFiles.AddRange(names)
             Next
+            ' The data is current up to fromtime when nothing newer is served.
+            lastfiletimestamp = fromtime
             If lsFiles.Count = 0 Then Return -1
             readcount = lsFiles.Count
             downloadcount = lsFiles.Count
-            lastfiletimestamp = ""
             For Each f As String In lsFiles
                 Dim ts As String = Path.GetFileName(f).Substring(0, 14)
                 If String.CompareOrdinal(ts, lastfiletimestamp) > 0 Then lastfiletimestamp = ts
