@@ -152,16 +152,13 @@ Namespace My
             End Set
         End Property
         
-        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("ftp://files.example/www/")>  _
-        Public Property FtpUri() As String
+        Public ReadOnly Property FtpUri() As String
             Get
                 Return CType(Me("FtpUri"),String)
             End Get
-            Set
-                Me("FtpUri") = value
-            End Set
         End Property
     End Class
 End Namespace
