@@ -6,29 +6,29 @@ Public Class FrmBat
 
         Call DGClr(dgS)
         dgS.Rows.Add()
-        dgS.Item("foc", 0).Value = "0"
-        dgS.Item("chk", 0).Value = False
+        dgS.Item("Foc", 0).Value = "0"
+        dgS.Item("Chk", 0).Value = False
         dgS.Rows.Add()
-        dgS.Item("foc", 1).Value = "+1"
-        dgS.Item("chk", 1).Value = False
+        dgS.Item("Foc", 1).Value = "+1"
+        dgS.Item("Chk", 1).Value = False
         dgS.Rows.Add()
-        dgS.Item("foc", 2).Value = "+2"
-        dgS.Item("chk", 2).Value = False
+        dgS.Item("Foc", 2).Value = "+2"
+        dgS.Item("Chk", 2).Value = False
         dgS.Rows.Add()
-        dgS.Item("foc", 3).Value = "+3"
-        dgS.Item("chk", 3).Value = False
+        dgS.Item("Foc", 3).Value = "+3"
+        dgS.Item("Chk", 3).Value = False
         dgS.Rows.Add()
-        dgS.Item("foc", 4).Value = "+4"
-        dgS.Item("chk", 4).Value = False
+        dgS.Item("Foc", 4).Value = "+4"
+        dgS.Item("Chk", 4).Value = False
         dgS.Rows.Add()
-        dgS.Item("foc", 5).Value = "+5"
-        dgS.Item("chk", 5).Value = False
+        dgS.Item("Foc", 5).Value = "+5"
+        dgS.Item("Chk", 5).Value = False
         dgS.Rows.Add()
-        dgS.Item("foc", 6).Value = "+6"
-        dgS.Item("chk", 6).Value = False
+        dgS.Item("Foc", 6).Value = "+6"
+        dgS.Item("Chk", 6).Value = False
         ' FNo must be 0 to 6 and set before the form is shown, because Load runs then. Any other
         ' value throws here.
-        dgS.Item("chk", FNo).Value = True
+        dgS.Item("Chk", FNo).Value = True
     End Sub
 
     Private Sub butCan_Click(sender As System.Object, e As System.EventArgs) Handles butCan.Click
@@ -57,7 +57,7 @@ Public Class FrmBat
         Dim f As Boolean
         f = False
         For i = 0 To dgS.Rows.Count - 1
-            If dgS.Item("chk", i).Value = True Then
+            If dgS.Item("Chk", i).Value = True Then
                 f = True
                 Exit For
             End If

@@ -58,17 +58,17 @@ Public Class FrmDeba
                 dg("sUBan", i).Value = Nz(dr("uban"))
                 dg("sBaName", i).Value = Nz(dr("baname"))
                 dg("sJocky", i).Value = Nz(dr("jockynm"))
-                If Val(Nz(dr("tninki"))) > 0 Then dg("stninki", i).Value = Nz(dr("tninki"))
+                If Val(Nz(dr("tninki"))) > 0 Then dg("sTNinki", i).Value = Nz(dr("tninki"))
                 ' The stored odds are ten times the shown value; for example, 35 is shown as
                 ' "3.5". A zero or missing value leaves the cell blank.
-                If Val(Nz(dr("todds"))) > 0 Then dg("soz", i).Value = Val(Nz(dr("todds")) / 10).ToString("0.0")
+                If Val(Nz(dr("todds"))) > 0 Then dg("sOz", i).Value = Val(Nz(dr("todds")) / 10).ToString("0.0")
 
                 ' A non-empty IjoNm text replaces the finishing position, and such rows get no
                 ' highlight.
                 If IjoNm(Nz(dr("ijocd"))) <> "" Then
-                    dg("schaku", i).Value = IjoNm(Nz(dr("ijocd")))
+                    dg("sChaku", i).Value = IjoNm(Nz(dr("ijocd")))
                 ElseIf Val(Nz(dr("chaku"))) > 0 Then
-                    dg("schaku", i).Value = Nz(dr("chaku"))
+                    dg("sChaku", i).Value = Nz(dr("chaku"))
                     Select Case Val(Nz(dr("chaku")))
                         Case 1
                             For icGr = 0 To dg.Columns.Count - 1

@@ -170,7 +170,7 @@ Partial Public Class FrmMain
         LoadDeba(False)
         'OUTPUT
         If dg.Rows.Count > 0 Then
-            dg.Sort(dg.Columns("cRID_U"), ListSortDirection.Ascending)
+            dg.Sort(New ColSort(dg.Columns("cRID_U"), ListSortDirection.Ascending))
             Try
                 ' The grid is sorted on cRID_U so rows sharing the first 16 characters sit
                 ' together. Each group becomes one line in each file: the code, then that column's
@@ -204,9 +204,9 @@ Partial Public Class FrmMain
 
                                 End If
 
-                                no1 &= "," & Val(Nz(dg.Item("cjk1", i).Value)).ToString
-                                no2 &= "," & Val(Nz(dg.Item("cjk2", i).Value)).ToString
-                                no3 &= "," & Val(Nz(dg.Item("cjk3", i).Value)).ToString
+                                no1 &= "," & Val(Nz(dg.Item("cJk1", i).Value)).ToString
+                                no2 &= "," & Val(Nz(dg.Item("cJk2", i).Value)).ToString
+                                no3 &= "," & Val(Nz(dg.Item("cJk3", i).Value)).ToString
                             Next
                             If no1 <> "" Then
                                 sw01.WriteLine(no1)

@@ -155,7 +155,7 @@ Partial Public Class FrmMain
                     sdr.Close()
 
                     If dgNSS.Rows.Count > 0 Then
-                        dgNSS.Sort(dgNSS.Columns("nN4"), System.ComponentModel.ListSortDirection.Descending)
+                        dgNSS.Sort(New ColSort(dgNSS.Columns("nN4"), System.ComponentModel.ListSortDirection.Descending))
                         dgNSS("nN4R", 0).Value = 1
                         N4(Nz(dgNSS("nRIDU", 0).Value)) = Val(Nz(dgNSS("nN4", 0).Value))
                         N4R(Nz(dgNSS("nRIDU", 0).Value)) = Val(Nz(dgNSS("nN4R", 0).Value))
@@ -171,7 +171,7 @@ Partial Public Class FrmMain
                             N4R(Nz(dgNSS("nRIDU", n2).Value)) = Val(Nz(dgNSS("nN4R", n2).Value))
                         Next
 
-                        dgNSS.Sort(dgNSS.Columns("nn5"), System.ComponentModel.ListSortDirection.Descending)
+                        dgNSS.Sort(New ColSort(dgNSS.Columns("nN5"), System.ComponentModel.ListSortDirection.Descending))
                         dgNSS("nN5R", 0).Value = 1
                         N5(Nz(dgNSS("nRIDU", 0).Value)) = Val(Nz(dgNSS("nN5", 0).Value))
                         N5R(Nz(dgNSS("nRIDU", 0).Value)) = Val(Nz(dgNSS("nN5R", 0).Value))
@@ -250,7 +250,7 @@ Partial Public Class FrmMain
                     ' Without a positive cp the rank stays empty and reads as 0. The rank cut then
                     ' hides the row whenever its threshold is 0 or more.
                     If Val(Nz(sdr("cp"))) > 0 Then
-                        dg("ccp", r).Value = Val(Nz(sdr("cp")))
+                        dg("cCP", r).Value = Val(Nz(sdr("cp")))
                         dg("cRank", r).Value = Val(Nz(sdr("rank")))
                     End If
 
@@ -292,7 +292,7 @@ Partial Public Class FrmMain
             Dim sjRow As Integer = CInt(CLng(lsR.Count) \ 3) '←130104ver0.94 レース数割る３でキャパオーバー行を求める
 
             If dg.Rows.Count > 0 Then
-                dg.Sort(dg.Columns("cSort1"), System.ComponentModel.ListSortDirection.Descending)
+                dg.Sort(New ColSort(dg.Columns("cSort1"), System.ComponentModel.ListSortDirection.Descending))
                 ' This relies on the descending cSort1 order, so the first row below yP.Point ends
                 ' both scans. Of two rows with the same cJOR, the one with the smaller rank value
                 ' gets "1" and the other gets "0". On equal ranks the later row gets "1". A
@@ -307,8 +307,8 @@ Partial Public Class FrmMain
                             Dim sum2 As Double = Val(Nz(dg("cSum", r2).Value))
                             If sum2 < sPnt Then Exit For
                             If sJOR = Nz(dg("cJOR", r2).Value) Then
-                                Dim sR1 As Integer = Val(Nz(dg("crank", r).Value))
-                                Dim sR2 As Integer = Val(Nz(dg("crank", r2).Value))
+                                Dim sR1 As Integer = Val(Nz(dg("cRank", r).Value))
+                                Dim sR2 As Integer = Val(Nz(dg("cRank", r2).Value))
                                 If sR1 < sR2 Then
                                     dg("cFlg", r).Value = "1"
                                     dg("cFlg", r2).Value = "0"
@@ -336,7 +336,7 @@ Partial Public Class FrmMain
                         dg.Rows(r).Visible = False
                     ElseIf Nz(dg("cFlg", r).Value) = "1" And yP.Dup = False Then
                         dg.Rows(r).Visible = False
-                    ElseIf Val(Nz(dg("crank", r).Value)) <= yP.CpCut + cbAN.SelectedIndex Then
+                    ElseIf Val(Nz(dg("cRank", r).Value)) <= yP.CpCut + cbAN.SelectedIndex Then
                         dg.Rows(r).Visible = False
                     Else
                         If yP.Jcc <> 0 Then
@@ -356,7 +356,7 @@ Partial Public Class FrmMain
 
                         ' These totals are never reset in this method, so they grow over all
                         ' fifteen passes and over repeated calls.
-                        tSum += Val(Nz(dg("ctan", r).Value))
+                        tSum += Val(Nz(dg("cTan", r).Value))
                         fSum += Val(Nz(dg("cFk", r).Value))
                         yCnt += 1
 
@@ -374,11 +374,11 @@ Partial Public Class FrmMain
                                 Else
                                     dicJiku1(uRidU) = 1
                                     yCnt2 += 1
-                                    tSum2 += Val(Nz(dg("ctan", r).Value))
+                                    tSum2 += Val(Nz(dg("cTan", r).Value))
                                     fSum2 += Val(Nz(dg("cFk", r).Value))
-                                    If Val(Nz(dg("ctan", r).Value)) > 0 Then tCnt2 += 1
+                                    If Val(Nz(dg("cTan", r).Value)) > 0 Then tCnt2 += 1
                                     If Val(Nz(dg("cFk", r).Value)) > 0 Then fCnt2 += 1
-                                    If Val(Nz(dg("ctan", r).Value)) > 0 Then tCnt += 1
+                                    If Val(Nz(dg("cTan", r).Value)) > 0 Then tCnt += 1
                                     If Val(Nz(dg("cFk", r).Value)) > 0 Then fCnt += 1
                                 End If
 
@@ -388,11 +388,11 @@ Partial Public Class FrmMain
                                 Else
                                     dicJiku2(uRidU) = 1
                                     yCnt2 += 1
-                                    tSum2 += Val(Nz(dg("ctan", r).Value))
+                                    tSum2 += Val(Nz(dg("cTan", r).Value))
                                     fSum2 += Val(Nz(dg("cFk", r).Value))
-                                    If Val(Nz(dg("ctan", r).Value)) > 0 Then tCnt2 += 1
+                                    If Val(Nz(dg("cTan", r).Value)) > 0 Then tCnt2 += 1
                                     If Val(Nz(dg("cFk", r).Value)) > 0 Then fCnt2 += 1
-                                    If Val(Nz(dg("ctan", r).Value)) > 0 Then tCnt += 1
+                                    If Val(Nz(dg("cTan", r).Value)) > 0 Then tCnt += 1
                                     If Val(Nz(dg("cFk", r).Value)) > 0 Then fCnt += 1
                                 End If
 
@@ -402,11 +402,11 @@ Partial Public Class FrmMain
                                 Else
                                     dicJiku3(uRidU) = 1
                                     yCnt2 += 1
-                                    tSum2 += Val(Nz(dg("ctan", r).Value))
+                                    tSum2 += Val(Nz(dg("cTan", r).Value))
                                     fSum2 += Val(Nz(dg("cFk", r).Value))
-                                    If Val(Nz(dg("ctan", r).Value)) > 0 Then tCnt2 += 1
+                                    If Val(Nz(dg("cTan", r).Value)) > 0 Then tCnt2 += 1
                                     If Val(Nz(dg("cFk", r).Value)) > 0 Then fCnt2 += 1
-                                    If Val(Nz(dg("ctan", r).Value)) > 0 Then tCnt += 1
+                                    If Val(Nz(dg("cTan", r).Value)) > 0 Then tCnt += 1
                                     If Val(Nz(dg("cFk", r).Value)) > 0 Then fCnt += 1
                                 End If
                         End Select
@@ -428,7 +428,7 @@ Partial Public Class FrmMain
             DGClr(dg2)
 
             ' Rows are unhidden and put in RID_U order, so dg2 lists picks race by race.
-            dg.Sort(dg.Columns("cRID_U"), System.ComponentModel.ListSortDirection.Ascending)
+            dg.Sort(New ColSort(dg.Columns("cRID_U"), System.ComponentModel.ListSortDirection.Ascending))
 
             Dim tC As Boolean
             Dim tUID As String

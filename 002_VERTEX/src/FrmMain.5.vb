@@ -311,13 +311,13 @@ Partial Public Class FrmMain
         Next
         Dim fP As New List(Of Integer)
         ' Checked rows 0 to 6 of dgS are the cbAN indexes exported for each date.
-        If frmX.dgS.Item("chk", 0).Value = True Then fP.Add(0)
-        If frmX.dgS.Item("chk", 1).Value = True Then fP.Add(1)
-        If frmX.dgS.Item("chk", 2).Value = True Then fP.Add(2)
-        If frmX.dgS.Item("chk", 3).Value = True Then fP.Add(3)
-        If frmX.dgS.Item("chk", 4).Value = True Then fP.Add(4)
-        If frmX.dgS.Item("chk", 5).Value = True Then fP.Add(5)
-        If frmX.dgS.Item("chk", 6).Value = True Then fP.Add(6)
+        If frmX.dgS.Item("Chk", 0).Value = True Then fP.Add(0)
+        If frmX.dgS.Item("Chk", 1).Value = True Then fP.Add(1)
+        If frmX.dgS.Item("Chk", 2).Value = True Then fP.Add(2)
+        If frmX.dgS.Item("Chk", 3).Value = True Then fP.Add(3)
+        If frmX.dgS.Item("Chk", 4).Value = True Then fP.Add(4)
+        If frmX.dgS.Item("Chk", 5).Value = True Then fP.Add(5)
+        If frmX.dgS.Item("Chk", 6).Value = True Then fP.Add(6)
         frmX.Dispose()
 
         MenuStrip1.Enabled = False
@@ -360,7 +360,7 @@ Partial Public Class FrmMain
                 If dg.Rows.Count > 0 Then
                     ' Sorting by cRID_U puts rows of the same race next to each other, so each
                     ' race becomes one CSV line.
-                    dg.Sort(dg.Columns("cRID_U"), System.ComponentModel.ListSortDirection.Ascending)
+                    dg.Sort(New ColSort(dg.Columns("cRID_U"), System.ComponentModel.ListSortDirection.Ascending))
 
                     Try
                         Using st1 As New StreamWriter(AppPath() & Fol(0, cbAN.SelectedIndex) & cbDt.SelectedItem.ToString.Replace("/", "") & ".csv"), _
@@ -393,9 +393,9 @@ Partial Public Class FrmMain
                                 End If
 
 
-                                o1 = o1 & "," & Val(Nz(dg("cjk1", h).Value)).ToString
-                                o2 = o2 & "," & Val(Nz(dg("cjk2", h).Value)).ToString
-                                o3 = o3 & "," & Val(Nz(dg("cjk3", h).Value)).ToString
+                                o1 = o1 & "," & Val(Nz(dg("cJk1", h).Value)).ToString
+                                o2 = o2 & "," & Val(Nz(dg("cJk2", h).Value)).ToString
+                                o3 = o3 & "," & Val(Nz(dg("cJk3", h).Value)).ToString
 
                             Next
                             ' Writes the last race, which the loop never flushes itself.

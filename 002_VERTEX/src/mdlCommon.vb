@@ -212,3 +212,26 @@ Module mdlCommon
     End Sub
 
 End Module
+
+''' <summary>
+''' Orders grid rows by one column as DataGridView.Sort(column, direction) does on Windows: by
+''' Comparer.Default on the cell values, equal rows kept in place. Mono's own sort takes any text
+''' of digits for a number and subtracts two of them as Integer, which misorders race ids and the
+''' cSort1 keys and throws.
+''' </summary>
+Public Class ColSort
+    Implements IComparer
+    Private ReadOnly Col As Integer
+    Private ReadOnly Dir As Integer
+
+    Public Sub New(ByVal column As DataGridViewColumn, ByVal direction As ComponentModel.ListSortDirection)
+        Col = column.Index
+        Dir = IIf(direction = ComponentModel.ListSortDirection.Ascending, 1, -1)
+    End Sub
+
+    Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+        Dim r As Integer = Comparer.Default.Compare(CType(x, DataGridViewRow).Cells(Col).Value, CType(y, DataGridViewRow).Cells(Col).Value)
+        If r = 0 Then Return CType(x, DataGridViewRow).Index - CType(y, DataGridViewRow).Index
+        Return Dir * r
+    End Function
+End Class
