@@ -6,6 +6,7 @@ Imports System.Threading
 ''' and a HOME of its own so that settings and the registry start empty.
 ''' </summary>
 Public Class AppFolder
+    Implements IDisposable
     Public ReadOnly Root As String
     Public ReadOnly Dir As String
     Public ReadOnly Home As String
@@ -163,6 +164,49 @@ Public Class AppFolder
         If Not File.Exists(f) Then Return ""
         Return File.ReadAllText(f)
     End Function
+
+    ''' <summary>
+    ''' Starts the index server stand-in (README) on a free port, serving Root/ftp, and points the
+    ''' copy's FtpUri at it. Returns the folder the index files go into.
+    ''' </summary>
+    Public Function Ftp() As String
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = DirectCast(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim d As String = Path.Combine(Root, "ftp", "www", "rpss", "newss")
+        Directory.CreateDirectory(d)
+        Server = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -p " & port & " -u FTP_USER_PLACEHOLDER -P FTP_PASSWORD_PLACEHOLDER -d """ & Path.Combine(Root, "ftp") & """") With {.UseShellExecute = False, .RedirectStandardError = True})
+        Server.BeginErrorReadLine()
+        Dim cfg As String = Path.Combine(Dir, "VERTEX.exe.config")
+        File.WriteAllText(cfg, File.ReadAllText(cfg).Replace("ftp://localhost:2121/www/", "ftp://localhost:" & port & "/www/"))
+        For i As Integer = 1 To 50
+            Try
+                Using c As New Net.Sockets.TcpClient("localhost", port)
+                End Using
+                Exit For
+            Catch ex As Exception
+                Thread.Sleep(100)
+            End Try
+        Next
+        Return d
+    End Function
+    Private Server As Process
+
+    ''' <summary>
+    ''' Runs the steps (see Driver) on VERTEX's forms through Tests.exe in the copy, with VERTEX's
+    ''' settings, and returns what the driver wrote.
+    ''' </summary>
+    Public Function Drive(ParamArray steps() As String) As String
+        File.WriteAllLines(Path.Combine(Dir, "steps.txt"), steps)
+        File.Copy(Path.Combine(Dir, "VERTEX.exe.config"), Path.Combine(Dir, "Tests.exe.config"), True)
+        Run("Tests.exe", "steps.txt", 90)
+        Return File.ReadAllText(Path.Combine(Dir, "driver.out"))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Server IsNot Nothing Then Kill(Server)
+    End Sub
 
     Public Shared Sub Kill(p As Process)
         Try
