@@ -94,6 +94,7 @@ Partial Public Class FrmMain
 
         Using oCmd As New SQLiteCommand(aDB)
 
+            cbDt.Items.Clear()
             oCmd.CommandText = "select * from rdate order by dt desc"
             Dim lList As New List(Of String)
             LogPut("RS", False)

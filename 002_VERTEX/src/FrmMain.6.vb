@@ -166,7 +166,7 @@ Partial Public Class FrmMain
         If cbDt.SelectedIndex < 0 Then Exit Sub
 
         ' Waiting for the external program to exit lets InitCb see the fetched data.
-        Shell(JVPath() & "\JVGet100.exe GET:NEXTJV", AppWinStyle.NormalNoFocus, True)
+        Shell(IO.Path.Combine(JVPath(), "JVGet100.exe") & " GET:NEXTJV", AppWinStyle.NormalNoFocus, True)
         InitCb()
     End Sub
 
@@ -175,7 +175,7 @@ Partial Public Class FrmMain
         Dim frm As New FrmInit
         If frm.ShowDialog = DialogResult.OK Then
 
-            Shell(JVPath() & "\JVGet100.exe INITIAL," & frm.DateTimePicker1.Value.ToString("yyyyMMdd"), AppWinStyle.NormalNoFocus, True)
+            Shell(IO.Path.Combine(JVPath(), "JVGet100.exe") & " INITIAL," & frm.DateTimePicker1.Value.ToString("yyyyMMdd"), AppWinStyle.NormalNoFocus, True)
             InitCb()
         End If
         frm.Dispose()
@@ -186,7 +186,7 @@ Partial Public Class FrmMain
 
         ' The date is passed without slashes and followed by "*". The grid reloads only after the
         ' program exits.
-        Shell(JVPath() & "\JVGet100.exe RT," & cbDt.SelectedItem.ToString.Replace("/", "") & "*", AppWinStyle.NormalNoFocus, True)
+        Shell(IO.Path.Combine(JVPath(), "JVGet100.exe") & " RT," & cbDt.SelectedItem.ToString.Replace("/", "") & "*", AppWinStyle.NormalNoFocus, True)
         butDeba_Click(butDeba, New System.EventArgs)
     End Sub
 
