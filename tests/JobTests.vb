@@ -110,8 +110,85 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Explore()
+    Public Sub OutCommandLineWritesTheFilesOfEveryFocusAndCloses()
         Using app As New AppFolder
+            RaceDay(app, app.Ftp(), D2, True)
+            Assert.Equal(0, app.Run("VERTEX.exe", "OUT," & D2, 60))
+            For Each f In From l In {"的中重視", "バランス", "回収重視"}, n In {"0", "+1", "+2", "+3", "+4", "+5", "+6"} Select l & "/" & n
+                Assert.Equal(12, Csv(app, f, D2).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BatchExportWritesTheTickedFocusesOfTheRangeRefusesBadInputAndStops()
+        Using app As New AppFolder
+            Dim ftp As String = app.Ftp()
+            RaceDay(app, ftp, D1)
+            RaceDay(app, ftp, D2, True)
+            Dim o As String = app.Drive("click FrmMain.Button1", "select FrmBat.cbDt1 0", "select FrmBat.cbDt2 1", "click FrmBat.butGo", "box OK",
+                                        "select FrmBat.cbDt1 1", "select FrmBat.cbDt2 0", "cell FrmBat.dgS Chk 0 False", "click FrmBat.butGo", "box OK",
+                                        "cell FrmBat.dgS Chk 2 True", "click FrmBat.butGo",
+                                        "click FrmMain.Button1", "click FrmBat.butGo", "!click FrmMain.butStop", "close FrmMain")
+            Assert.Equal({"box VERTEX(体験版): 日付範囲が不正です。", "box VERTEX(体験版): フォーカスを選択してください。"}, Lines(o, "box"))
+            For Each f In {"的中重視", "バランス", "回収重視"}
+                Assert.Contains(D1 & "06010112,", Csv(app, f & "/+2", D1))
+                Assert.Contains("2025122806010112,", Csv(app, f & "/+2", D2))
+                Assert.Null(Csv(app, f & "/0", D2))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RaceCardShowsTheRaceWithPicksIndicesAndResults()
+        Using app As New AppFolder
+            Dim ftp As String = app.Ftp()
+            RaceDay(app, ftp, D1)
+            RaceDay(app, ftp, D2, True)
+            Dim o As String = app.Drive("click FrmMain.butDeba", "cellclick FrmMain.dg2 dMei 5", "dump FrmDeba", "dump FrmDeba.lbRNm", "dump FrmDeba.dg", "close FrmDeba", "close FrmMain")
+            Assert.StartsWith("FrmDeba=2025/12/28 東京6R|", Lines(o, "FrmDeba=")(0))
+            Assert.Contains("FrmDeba.lbRNm=東京6R 芝1600m 15:00発走 [フォーカス 0]", o)
+            Assert.Equal(4, Lines(o, "FrmDeba.dg|").Length)
+            Assert.Contains("FrmDeba.dg|v|sRID_U=202512280501010602|sWBan=2|sUBan=02|sBaName=ホース0602|sJocky=騎手00062|sTNinki=2|sOz=4.0|sMk1=1|sMk2=|sMk3=1|sN1=86|sN1R=2|sN2=81|sN2R=2|sN3=76|sN3R=2|sN4=66|sN4R=2|sN5=14.0|sN5R=2|sChaku=2", o)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MaintenanceDeletesTheIndexOfTheRangeAndAFailedDownloadLeavesTheGrids()
+        Using app As New AppFolder
+            Dim ftp As String = app.Ftp()
+            RaceDay(app, ftp, D1)
+            RaceDay(app, ftp, D2, True)
+            app.Drive("click FrmMain.butDeba", "select FrmMain.cbDt 1", "click FrmMain.butDeba", "close FrmMain")
+            Assert.Equal(96L, app.Scalar("select count(*) from ss0"))
+            For Each f In Directory.GetFiles(ftp)
+                File.Delete(f)
+            Next
+            Dim o As String = app.Drive("click FrmMain.butDeba", "click FrmMain.SMenu3", "select FrmMaint.cbDt1 0", "select FrmMaint.cbDt2 1", "click FrmMaint.Button1", "box OK",
+                                        "select FrmMaint.cbDt1 1", "select FrmMaint.cbDt2 0", "click FrmMaint.Button1", "box OK", "click FrmMain.butDeba", "dump FrmMain.dg2", "close FrmMain")
+            Assert.Equal({"box VERTEX(体験版): 日付範囲が不正です。", "box VERTEX(体験版): メンテナンスが完了しました。"}, Lines(o, "box"))
+            Assert.Equal(0L, app.Scalar("select (select count(*) from ss0)+(select count(*) from dtlist)+(select count(*) from ridlist)"))
+            Assert.Contains("FrmMain.dg2 rows=17", o)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MenusRunJVGet100AndReload()
+        Using app As New AppFolder
+            RaceDay(app, app.Ftp(), D2, True)
+            app.Env("JVLINK_DATA") = Path.Combine(app.Root, "jv")
+            Directory.CreateDirectory(app.Env("JVLINK_DATA"))
+            Dim o As String = app.Drive("click FrmMain.sMenu1", "dump FrmMain.cbDt", "click FrmMain.sMenu2", "set FrmInit.DateTimePicker1 2025/12/01", "click FrmInit.Button1",
+                                        "dump FrmMain.cbDt", "click FrmMain.Button3", "dump FrmMain.dg2", "select FrmMain.cbAN 2", "close FrmMain")
+            ' JVGet100 ran three times (RT with a day pattern reads no calendar), the days were reloaded once each, the grid after RT.
+            Dim runs() As String = app.ReadLog("JVGET100").Split({"JVGET100 システム起動"}, StringSplitOptions.None)
+            Assert.Equal(4, runs.Length)
+            Assert.Contains("開催カレンダー取得", runs(1))
+            Assert.Contains("更新データ取得完了", runs(2))
+            Assert.DoesNotContain("開催カレンダー", runs(3))
+            Assert.Equal({"FrmMain.cbDt=0|2025/12/28", "FrmMain.cbDt=0|2025/12/28"}, Lines(o, "FrmMain.cbDt"))
+            Assert.Contains("FrmMain.dg2 rows=11", o)
+            Assert.Contains("<value>2</value>", File.ReadAllText(Directory.GetFiles(Path.Combine(app.Home, ".local", "share", "Tests"), "user.config", SearchOption.AllDirectories)(0)))
         End Using
     End Sub
 End Class
