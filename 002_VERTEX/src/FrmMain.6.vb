@@ -166,7 +166,7 @@ Partial Public Class FrmMain
         If cbDt.SelectedIndex < 0 Then Exit Sub
 
         ' Waiting for the external program to exit lets InitCb see the fetched data.
-        Shell(JVPath() & "\JVGet100.exe GET:NEXTJV", AppWinStyle.NormalNoFocus, True)
+        Shell(IO.Path.Combine(JVPath(), "JVGet100.exe") & " GET:NEXTJV", AppWinStyle.NormalNoFocus, True)
         InitCb()
     End Sub
 
@@ -175,7 +175,7 @@ Partial Public Class FrmMain
         Dim frm As New FrmInit
         If frm.ShowDialog = DialogResult.OK Then
 
-            Shell(JVPath() & "\JVGet100.exe INITIAL," & frm.DateTimePicker1.Value.ToString("yyyyMMdd"), AppWinStyle.NormalNoFocus, True)
+            Shell(IO.Path.Combine(JVPath(), "JVGet100.exe") & " INITIAL," & frm.DateTimePicker1.Value.ToString("yyyyMMdd"), AppWinStyle.NormalNoFocus, True)
             InitCb()
         End If
         frm.Dispose()
@@ -186,14 +186,15 @@ Partial Public Class FrmMain
 
         ' The date is passed without slashes and followed by "*". The grid reloads only after the
         ' program exits.
-        Shell(JVPath() & "\JVGet100.exe RT," & cbDt.SelectedItem.ToString.Replace("/", "") & "*", AppWinStyle.NormalNoFocus, True)
+        Shell(IO.Path.Combine(JVPath(), "JVGet100.exe") & " RT," & cbDt.SelectedItem.ToString.Replace("/", "") & "*", AppWinStyle.NormalNoFocus, True)
         butDeba_Click(butDeba, New System.EventArgs)
     End Sub
 
     Private Sub FrmMain_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' Only the normal window state is saved, so maximized or minimized sizes never replace the
-        ' restored size. Settings are saved on every resize event.
-        If WindowState = FormWindowState.Normal Then
+        ' restored size. Settings are saved on every resize of the visible window, so the resizes while
+        ' the form is built do not overwrite the saved size before Form1_Shown restores it.
+        If WindowState = FormWindowState.Normal AndAlso Visible Then
             My.Settings.fWidth = Me.Size.Width
             My.Settings.fHeight = Me.Size.Height
             Console.WriteLine(Me.Size.Height)
