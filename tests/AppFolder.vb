@@ -89,17 +89,7 @@ Public Class AppFolder
     ''' answers a message box.
     ''' </summary>
     Public Function Run(exe As String, args As String, Optional timeoutSec As Integer = 120, Optional boxTitle As String = "") As Integer
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(Dir, exe) & """ " & args)
-        psi.UseShellExecute = False
-        psi.WorkingDirectory = Dir
-        psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        psi.EnvironmentVariables("HOME") = Home
-        psi.EnvironmentVariables("XDG_DATA_HOME") = Path.Combine(Home, ".local", "share")
-        psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(Home, ".config")
-        For Each kv In Env
-            psi.EnvironmentVariables(kv.Key) = kv.Value
-        Next
-        Using p As Process = Process.Start(psi)
+        Using p As Process = Start(exe, args)
             Dim limit As DateTime = Now.AddSeconds(timeoutSec)
             Do Until p.WaitForExit(1000)
                 If boxTitle <> "" Then Key(boxTitle, "Return")
@@ -128,7 +118,7 @@ Public Class AppFolder
     End Function
 
     ''' <summary>
-    ''' Waits up to timeoutSec for a visible window whose title contains title (xdotool matches ASCII titles only; Mono sets no
+    ''' Waits up to timeoutSec for a window whose title matches the pattern title (xdotool matches ASCII titles only; Mono sets no
     ''' window pid, and the tests run one at a time).
     ''' </summary>
     Public Shared Function WaitWindow(p As Process, title As String, Optional timeoutSec As Integer = 60) As Boolean
