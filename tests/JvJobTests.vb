@@ -30,7 +30,7 @@ Public Class JvJobTests
         Dim d As String = Day(-2), rid As String = d & "05010101"
         jv.Put("YSCH/" & Day(-30) & "000000.txt", JvRecords.YS(Day(3), "06"))
         jv.Put("RACE/" & Day(-20) & "120000.txt", JvRecords.RA(Day(-20) & "05010101", "7", "前"))
-        jv.Put("RACE/" & d & "120000.txt", JvRecords.RA(rid, "2", "東京特別"), JvRecords.SE(rid, "01", "2", "01001", "570"), JvRecords.HR(rid, "01", "350"))
+        jv.Put("RACE/" & d & "120000.txt", JvRecords.RA(rid, "2", "東京特別"), JvRecords.SE(rid, "01", "2", "01001", "570"), JvRecords.SE(rid, "02", "2", "01005", "550", , ""), JvRecords.HR(rid, "01", "350"))
         jv.Put("DIFF/" & d & "130000.txt", JvRecords.UM("2020100001", "テストホース"))
         jv.Put("BLOD/" & d & "130000.txt", JvRecords.HN("11000001", "2020100001", "テストホース"))
         jv.Put("0B12/" & rid & ".txt", JvRecords.SE(rid, "01", "2", "01002", "560"))
@@ -41,6 +41,8 @@ Public Class JvJobTests
         Assert.Equal("東京特別 " & Now.AddDays(-2).ToString("yyyy/MM/dd") & " 15:30:00", Q(app, "select group_concat(racename||' '||hasso) from race_o"))
         Assert.Equal("01002 560", Q(app, "select jockycd||' '||kinryo from race_all where rid_u='" & rid & "01'"))
         Assert.Equal("350", Q(app, "select tanht from tanres where rid='" & rid & "'"))
+        ' A runner without an apprentice code is stored with no allowance.
+        Assert.Equal("01005 null", Q(app, "select jockycd||' '||ifnull(genryo,'null') from race_all where rid_u='" & rid & "02'"))
         Assert.Equal("テストホース テストホース", Q(app, "select h.baname||' '||b.baname from horse h, blood b"))
         Assert.Equal(d & "120000", Setting(app, "Last_RACE"))
         Assert.Equal(d & "130000", Setting(app, "Last_Mast"))
@@ -86,9 +88,9 @@ Public Class JvJobTests
         Dim app As New AppFolder, jv As New JvRecords(app)
         Dim d As String = Day(0), rid As String = d & "05010111", other As String = d & "05010112"
         app.Exec("dbRA", "insert into race_o(rid,jocd,ijocd) values('" & rid & "','05','2'),('" & other & "','05','2')")
-        app.Exec("dbSE", "insert into race_all(rid_u,rid,jockycd,kinryo,ijocd) values('" & rid & "01','" & rid & "','01001',570,'0'),('" & rid & "02','" & rid & "','01002',570,'0')")
+        app.Exec("dbSE", "insert into race_all(rid_u,rid,jockycd,kinryo,ijocd) values('" & rid & "01','" & rid & "','01001',570,'0'),('" & rid & "02','" & rid & "','01002',570,'0'),('" & rid & "03','" & rid & "','01003',570,'0')")
         jv.Put("0B31/" & rid & ".txt", JvRecords.O1(rid, "01", "0035", "0012", "0018"))
-        jv.Put("0B12/" & rid & ".txt", JvRecords.RA(rid, "7", "東京特別"), JvRecords.SE(rid, "01", "7", "01001", "570", "01"), JvRecords.HR(rid, "01", "350"))
+        jv.Put("0B12/" & rid & ".txt", JvRecords.RA(rid, "7", "東京特別"), JvRecords.SE(rid, "01", "7", "01001", "570", "01"), JvRecords.SE(rid, "03", "7", "01007", "560", "03", ""), JvRecords.HR(rid, "01", "350"))
         jv.Put("0B11/" & rid & ".txt", JvRecords.WH(rid, "01", "480", "+004"))
         jv.Put("0B14/" & d & ".txt", JvRecords.JC(rid, "02", "550", "01003"), JvRecords.AV(rid, "02"), JvRecords.TC(rid, "1545"))
 
@@ -99,6 +101,7 @@ Public Class JvJobTests
         Assert.Equal("350", Q(app, "select tanht from tanres where rid_u='" & rid & "01'"))
         Assert.Equal(rid & "7 " & other & "2", Q(app, "select group_concat(rid||ijocd,' ') from (select * from race_o order by rid)"))
         Assert.Equal("01003 550 1", Q(app, "select jockycd||' '||kinryo||' '||ijocd from race_all where rid_u='" & rid & "02'"))
+        Assert.Equal("01007 560", Q(app, "select jockycd||' '||kinryo from race_all where rid_u='" & rid & "03'"))
         Assert.Equal(Now.ToString("yyyy/MM/dd") & " 15:45:00", Q(app, "select hasso from race_o where rid='" & rid & "'"))
     End Sub
 

@@ -41,9 +41,9 @@ Public Class JvRecords
         Return Rec("RA" & kind, 1272, 12, rid, 573, name, 617, "13", 698, "1600", 706, "11", 874, "1530", 882, "16", 884, "16", 889, "1")
     End Function
 
-    ''' <summary>A runner: horse number, jockey, weight carried (x10), place.</summary>
-    Public Shared Function SE(rid As String, uban As String, kind As String, jockey As String, kinryo As String, Optional chaku As String = "00") As String
-        Return Rec("SE" & kind, 555, 12, rid, 28, "1", 29, uban, 31, "2020100001", 289, kinryo, 297, jockey, 307, "騎手", 323, "0", 325, "480", 328, "+004", 332, "0", 333, chaku, 335, chaku)
+    ''' <summary>A runner: horse number, jockey, weight carried (x10), place, apprentice code (blank when "").</summary>
+    Public Shared Function SE(rid As String, uban As String, kind As String, jockey As String, kinryo As String, Optional chaku As String = "00", Optional minarai As String = "0") As String
+        Return Rec("SE" & kind, 555, 12, rid, 28, "1", 29, uban, 31, "2020100001", 289, kinryo, 297, jockey, 307, "騎手", 323, minarai, 325, "480", 328, "+004", 332, "0", 333, chaku, 335, chaku)
     End Function
 
     ''' <summary>Payouts: the win of horse uban paying pay yen.</summary>

@@ -705,10 +705,10 @@ Public Class FrmMain
                                         ' give 1*600 + 34*10 + 5 = 945.
                                         Sec = Val(MidB(Buff, 339, 1)) * 600 + Val(MidB(Buff, 340, 2)) * 10 + Val(MidB(Buff, 342, 1))
 
-                                        Genryo = ""
+                                        Genryo = "null"
 
                                         ' The one-character code is stored as its negative, so
-                                        ' code 2 becomes -2.
+                                        ' code 2 becomes -2. Any other code is stored as null.
                                         Select Case MidB(Buff, 323, 1)
                                             Case "0"
                                                 Genryo = "0"
@@ -1537,6 +1537,7 @@ Public Class FrmMain
                         JV.JVClose()
                         Return False
                     ElseIf DLSts < 0 Then
+                        gErrMsg = DLSts.ToString
                         Sts("ダウンロードエラー " & gErrMsg)
                         JV.JVClose()
                         Return False
@@ -1724,7 +1725,7 @@ Public Class FrmMain
                                                 ' column: "1","34","5" gives 945.
                                                 Sec = Val(MidB(Buff, 339, 1)) * 600 + Val(MidB(Buff, 340, 2)) * 10 + Val(MidB(Buff, 342, 1))
 
-                                                Genryo = ""
+                                                Genryo = "null"
 
                                                 Select Case MidB(Buff, 323, 1)
                                                     Case "0"
@@ -2282,6 +2283,7 @@ Public Class FrmMain
                 JV.JVClose()
                 Return False
             ElseIf DLSts < 0 Then
+                gErrMsg = DLSts.ToString
                 Sts("開催ダウンロードエラー " & gErrMsg)
                 JV.JVClose()
                 Return False

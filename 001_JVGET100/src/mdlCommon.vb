@@ -103,7 +103,10 @@ Module mdlCommon
         Dim rd As SQLiteDataReader
 
         ' InitSL reads through aDB, which OpenDB replaces with a new connection on each call.
-        OpenDB("dbMaster")
+        If OpenDB("dbMaster") = False Then
+            LogPut("InitSL " & gErrMsg, True)
+            Exit Sub
+        End If
         Using cmd As New SQLiteCommand(aDB)
             cmd.CommandText = "select * from jo_mst"
             rd = cmd.ExecuteReader
@@ -245,6 +248,7 @@ Module mdlCommon
             Return ""
         End If
         Str = RegkeySW.GetValue(rKey, "")
+        RegkeySW.Close()
         Return Str
     End Function
 
