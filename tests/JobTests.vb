@@ -78,9 +78,10 @@ Public Class JobTests
             Dim ftp As String = app.Ftp()
             RaceDay(app, ftp, D1)
             RaceDay(app, ftp, D2, True)
+            Directory.Delete(Path.Combine(app.Dir, "回収重視", "+6"))
             Dim o As String = app.Drive("click FrmMain.butDeba", "dump FrmMain.dg2", "dump FrmMain.lbFKai", "dump FrmMain.lbFTeki",
                                         "select FrmMain.cb 2", "dump FrmMain.dg2", "dump FrmMain.lbTKai", "select FrmMain.cbAN 1", "dump FrmMain.dg2",
-                                        "click FrmMain.butDeba", "select FrmMain.cbDt 1", "dump FrmMain.dg2", "close FrmMain")
+                                        "click FrmMain.butDeba", "select FrmMain.cbAN 6", "click FrmMain.butDeba", "box OK", "select FrmMain.cbDt 1", "dump FrmMain.dg2", "close FrmMain")
             ' The index is stored, the N files written, the downloaded files gone.
             Assert.Equal(48L, app.Scalar("select count(*) from ss0 where rid_u glob '" & D2 & "*'"))
             Assert.Equal(D2, app.Scalar("select dt from dtlist"))
@@ -106,6 +107,9 @@ Public Class JobTests
             Assert.NotEqual("FrmMain.lbTKai=単回：0.0%", Lines(o, "FrmMain.lbTKai")(0))
             ' A new focus or day clears the grids.
             Assert.Equal(2, Lines(o, "FrmMain.dg2 rows=0").Length)
+            ' A focus folder that is missing is told of in a box.
+            Assert.StartsWith("box VERTEX(体験版): ", Lines(o, "box").Single)
+            Assert.Contains("+6", Lines(o, "box").Single)
         End Using
     End Sub
 
@@ -126,11 +130,16 @@ Public Class JobTests
             Dim ftp As String = app.Ftp()
             RaceDay(app, ftp, D1)
             RaceDay(app, ftp, D2, True)
+            Directory.Delete(Path.Combine(app.Dir, "的中重視", "+1"))
             Dim o As String = app.Drive("click FrmMain.Button1", "select FrmBat.cbDt1 0", "select FrmBat.cbDt2 1", "click FrmBat.butGo", "box OK",
                                         "select FrmBat.cbDt1 1", "select FrmBat.cbDt2 0", "cell FrmBat.dgS Chk 0 False", "click FrmBat.butGo", "box OK",
-                                        "cell FrmBat.dgS Chk 2 True", "click FrmBat.butGo",
+                                        "cell FrmBat.dgS Chk 1 True", "cell FrmBat.dgS Chk 2 True", "click FrmBat.butGo", "box OK", "box OK",
                                         "click FrmMain.Button1", "click FrmBat.butGo", "!click FrmMain.butStop", "close FrmMain")
-            Assert.Equal({"box VERTEX(体験版): 日付範囲が不正です。", "box VERTEX(体験版): フォーカスを選択してください。"}, Lines(o, "box"))
+            Dim boxes() As String = Lines(o, "box")
+            Assert.Equal({"box VERTEX(体験版): 日付範囲が不正です。", "box VERTEX(体験版): フォーカスを選択してください。"}, boxes.Take(2))
+            ' The missing folder of focus +1 is told of once for each day.
+            Assert.Equal(4, boxes.Length)
+            Assert.All(boxes.Skip(2), Sub(b) Assert.Contains("+1", b))
             For Each f In {"的中重視", "バランス", "回収重視"}
                 Assert.Contains(D1 & "06010112,", Csv(app, f & "/+2", D1))
                 Assert.Contains("2025122806010112,", Csv(app, f & "/+2", D2))

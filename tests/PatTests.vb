@@ -26,7 +26,8 @@ Public Class PatTests
             Assert.NotEmpty(chosen)
 
             Dim o As String = app.Drive("click FrmMain.butDeba", "click FrmMain.butPat", "set FrmPAT.txINET INET01", "set FrmPAT.txKANYU K01", "set FrmPAT.TxPSW 1234", "set FrmPAT.TxPARS 5678",
-                                        "set FrmPAT.txTan 200", "set FrmPAT.TxUT 100", "click FrmPAT.Button1", "box OK", "click FrmPAT.butGO", "box Yes", "box OK", "close FrmMain")
+                                        "set FrmPAT.txTan 200", "set FrmPAT.TxUT 100", "click FrmPAT.Button1", "box OK", "click FrmPAT.butGO", "box Yes", "box OK",
+                                        "click FrmMain.butPat", "dump FrmPAT.TxPSW", "close FrmPAT", "close FrmMain")
 
             Dim bets() As String = File.ReadAllLines(Path.Combine(app.Dir, "DL", "KM", D2 & ".csv"), Text.Encoding.GetEncoding("shift_jis"))
             Dim tan = bets.Where(Function(b) b.Contains(",TAN,")).ToArray
@@ -44,7 +45,15 @@ Public Class PatTests
             Dim boxes = o.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("box")).ToArray
             Assert.Equal({"box VERTEX: OK", "box VERTEX(体験版): 合計" & (200 * tan.Length + 100 * partners) & " OK?", "box VERTEX: 完了しました。"}, boxes)
             ' The stand-in logged the file it was handed.
-            Assert.Contains(tan(0), File.ReadAllText(Path.Combine(app.Dir, "ipat.log"), Text.Encoding.GetEncoding("shift_jis")))
+            Dim ipat As String = File.ReadAllText(Path.Combine(app.Dir, "ipat.log"), Text.Encoding.GetEncoding("shift_jis"))
+            Assert.Contains(tan(0), ipat)
+            Assert.Contains(" INET01" & vbLf, ipat)
+            ' The account is kept encrypted in the user settings and shown again in the dialog.
+            Dim uc As String = File.ReadAllText(Directory.GetFiles(Path.Combine(app.Home, ".local", "share"), "user.config", SearchOption.AllDirectories)(0))
+            For Each v In {"INET01", "K01", "1234", "5678"}
+                Assert.DoesNotContain(">" & v & "<", uc)
+            Next
+            Assert.Contains("FrmPAT.TxPSW=1234", o)
         End Using
     End Sub
 

@@ -10,7 +10,7 @@ Public Class FrmDeba
         cRID = Mid(Nz(OFm.dg2("dRID_U", oRow).Value), 1, 16)
         ' Positive values get a "+" prefix. Zero and negative values are shown as they are, since
         ' a negative number already carries its "-".
-        If oAN <> 0 Then
+        If oAN > 0 Then
             anno = "+" + oAN.ToString
         Else
             anno = oAN.ToString

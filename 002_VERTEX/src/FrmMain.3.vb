@@ -71,7 +71,7 @@ Partial Public Class FrmMain
                 ' param(1) has no slashes, such as 20150913, so the items are compared with theirs
                 ' removed.
                 For a = 0 To cbDt.Items.Count - 1 'ハコ
-                    If cbDt.Items(a).ToString.Replace("/", "") = param(1) Then
+                    If param.Length > 1 AndAlso cbDt.Items(a).ToString.Replace("/", "") = param(1) Then
                         cbDt.SelectedIndex = a
                         fd = True
                         Exit For
@@ -223,6 +223,7 @@ Partial Public Class FrmMain
                     End Using
                 End Using
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "VERTEX(体験版)")
             End Try
         End If
 

@@ -49,6 +49,7 @@ Partial Public Class FrmMain
                 End Select
 
             Loop
+            dr.Close()
         End Using
 
         If r1.Length > 3 Then
@@ -405,7 +406,7 @@ Partial Public Class FrmMain
 
                         End Using
                     Catch ex As Exception
-
+                        MsgBox(ex.Message, MsgBoxStyle.Critical, "VERTEX(体験版)")
                     End Try
 
                 End If
@@ -627,6 +628,8 @@ LP:
         Catch ex As Exception
             FtpDown2 = ex.Message
         End Try
+        If fileStm IsNot Nothing Then fileStm.Close()
+        If respStm IsNot Nothing Then respStm.Close()
         If ftpRes IsNot Nothing Then
             ftpRes.Close()
         End If
