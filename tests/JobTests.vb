@@ -131,15 +131,16 @@ Public Class JobTests
             RaceDay(app, ftp, D1)
             RaceDay(app, ftp, D2, True)
             Directory.Delete(Path.Combine(app.Dir, "的中重視", "+1"))
+            Directory.Delete(Path.Combine(app.Dir, "N4"))
             Dim o As String = app.Drive("click FrmMain.Button1", "select FrmBat.cbDt1 0", "select FrmBat.cbDt2 1", "click FrmBat.butGo", "box OK",
                                         "select FrmBat.cbDt1 1", "select FrmBat.cbDt2 0", "cell FrmBat.dgS Chk 0 False", "click FrmBat.butGo", "box OK",
-                                        "cell FrmBat.dgS Chk 1 True", "cell FrmBat.dgS Chk 2 True", "click FrmBat.butGo", "box OK", "box OK",
+                                        "cell FrmBat.dgS Chk 1 True", "cell FrmBat.dgS Chk 2 True", "click FrmBat.butGo", "box OK", "box OK", "box OK", "box OK",
                                         "click FrmMain.Button1", "click FrmBat.butGo", "!click FrmMain.butStop", "close FrmMain")
             Dim boxes() As String = Lines(o, "box")
             Assert.Equal({"box VERTEX(体験版): 日付範囲が不正です。", "box VERTEX(体験版): フォーカスを選択してください。"}, boxes.Take(2))
-            ' The missing folder of focus +1 is told of once for each day.
-            Assert.Equal(4, boxes.Length)
-            Assert.All(boxes.Skip(2), Sub(b) Assert.Contains("+1", b))
+            ' The missing folders, N4 of the index and focus +1, are told of once for each day.
+            Assert.Equal(6, boxes.Length)
+            Assert.Equal({"N4", "+1", "N4", "+1"}, From b In boxes.Skip(2) Select If(b.Contains("N4"), "N4", If(b.Contains("+1"), "+1", b)))
             For Each f In {"的中重視", "バランス", "回収重視"}
                 Assert.Contains(D1 & "06010112,", Csv(app, f & "/+2", D1))
                 Assert.Contains("2025122806010112,", Csv(app, f & "/+2", D2))

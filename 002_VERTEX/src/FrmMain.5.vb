@@ -142,8 +142,8 @@ Partial Public Class FrmMain
                 com.Parameters.AddWithValue("@dt", Dt)
                 com.ExecuteNonQuery()
                 tr.Commit()
-                ' Export errors are swallowed after the commit, so the function still returns True
-                ' even if some CSV files were not written.
+                ' An export error is shown in a box; the function still returns True, as the import
+                ' is committed.
                 Try
 
                     Using st4 As New StreamWriter(AppPath() & "\N4\N4_" & Dt & ".csv", False), st5 As New StreamWriter(AppPath() & "\N5\N5_" & Dt & ".csv", False)
@@ -209,7 +209,7 @@ Partial Public Class FrmMain
                         End Using
                     End Using
                 Catch ex As Exception
-
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, "VERTEX(体験版)")
                 End Try
             End If
 
