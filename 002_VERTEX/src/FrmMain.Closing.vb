@@ -6,7 +6,7 @@ Partial Public Class FrmMain
     ''' closing the window, Application.Exit and Windows shutdown. e.Cancel is never set, so this
     ''' handler never stops the form from closing.
     ''' </summary>
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' SelectedIndex is -1 when nothing is selected in cbAN, so -1 can be stored here. Any code
         ' that restores tbVal must handle -1. It must also handle an index past the end of the
         ' list if cbAN ends up with fewer items next time.

@@ -193,7 +193,7 @@ Partial Public Class FrmMain
     Private Sub FrmMain_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' Only the normal window state is saved, so maximized or minimized sizes never replace the
         ' restored size. Settings are saved on every resize of the visible window, so the resizes while
-        ' the form is built do not overwrite the saved size before Form1_Shown restores it.
+        ' the form is built do not overwrite the saved size before FrmMain_Shown restores it.
         If WindowState = FormWindowState.Normal AndAlso Visible Then
             My.Settings.fWidth = Me.Size.Width
             My.Settings.fHeight = Me.Size.Height

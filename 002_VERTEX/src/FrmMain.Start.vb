@@ -4,7 +4,7 @@ Imports System.Data.SQLite
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LogPut("DG BUFFER", False)
         Dim pinfo As System.Reflection.PropertyInfo
         Dim dgType As Type = GetType(DataGridView)
@@ -35,7 +35,7 @@ Partial Public Class FrmMain
         End If
     End Sub
 
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub FrmMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim a, b As Integer
 
         LogPut("SIZE", False)

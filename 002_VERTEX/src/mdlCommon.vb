@@ -8,7 +8,7 @@ Module mdlCommon
     Public aDB As SQLiteConnection
     Public gErrMsg As String = ""
     ''' <summary>
-    ''' The main window, set by Form1_Load. FrmDeba reads its grid and index dictionaries.
+    ''' The main window, set by FrmMain_Load. FrmDeba reads its grid and index dictionaries.
     ''' </summary>
     Public OFm As FrmMain
 
