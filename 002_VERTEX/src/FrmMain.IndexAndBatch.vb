@@ -508,18 +508,13 @@ LP:
         End If
 
         Dim jsCol As String = ""
-        Dim jsCol2 As String = ""
-        Dim jsColm As String = ""
 
         jsCol = "dJk" & (cb.SelectedIndex + 1).ToString
-        jsCol2 = "dJk" & (cb.SelectedIndex + 1).ToString
-        jsColm = "dKm" & (cb.SelectedIndex + 1).ToString
 
         dg2.Columns("dJk1").Visible = False
         dg2.Columns("dJk2").Visible = False
         dg2.Columns("dJk3").Visible = False
         dg2.Columns(jsCol).Visible = True
-        dg2.Columns(jsCol2).Visible = True
 
         ' Only rows with a value in the chosen dJk column stay visible.
         For i As Integer = 0 To dg2.Rows.Count - 1
@@ -559,7 +554,6 @@ LP:
         ' Returns the first 3 characters of the server status, which is the reply code, on
         ' success, or the exception message on failure.
         FtpDown2 = ""
-        Dim FullPath As String = Fnm     'ダウンロードしたファイルを保存するパス
         Call Sts(ttl & GetFileNameFromPath(Fnm) & "ダウンロード")
         '既存のファイルを削除
         If System.IO.File.Exists(Fnm) Then
@@ -584,7 +578,6 @@ LP:
             ftpuri = New Uri(Uri & fFolder & "/" & GetFileNameFromPath(Fnm))
         End If
 
-        Dim SaveFile As String = FullPath
         Dim reqFTP As FtpWebRequest = Nothing
         Dim ftpRes As FtpWebResponse = Nothing
         Dim respStm As Stream = Nothing
@@ -607,7 +600,7 @@ LP:
             ftpRes = DirectCast(reqFTP.GetResponse(), FtpWebResponse)
             respStm = ftpRes.GetResponseStream()
             'ローカルに保存するファイルの準備
-            fileStm = New FileStream(SaveFile, FileMode.Create, FileAccess.Write)
+            fileStm = New FileStream(Fnm, FileMode.Create, FileAccess.Write)
             'ファイルへの書き込み
             Dim buf(1023) As Byte
             While True

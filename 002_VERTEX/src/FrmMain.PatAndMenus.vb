@@ -133,7 +133,7 @@ Partial Public Class FrmMain
                     ' This 4096-character buffer receives the result text from the library.
                     Dim sbresult As StringBuilder = New StringBuilder("" & vbNullChar, 4096)
                     Dim cd As Integer
-                    cd = IPAT_LIB.ipat_call(310, 1, New StringBuilder(fn), sbresult, sblog)
+                    cd = IPAT_LIB.ipat_call(IPAT_LIB.処理コード投票機能半自動, IPAT_LIB.データ種別ファイル名指定, New StringBuilder(fn), sbresult, sblog)
 
                     ' A nonzero code means failure, and ErrProc turns it into the message shown.
                     If cd <> 0 Then

@@ -289,7 +289,7 @@ Partial Public Class FrmMain
             Dim sPnt As Integer = yP.Point
             ' lsR also holds the races added while reading race_all, and this count includes them.
             ' With 24 races, at most 8 rows per parameter set survive the filters below.
-            Dim sjRow As Integer = CInt(CLng(lsR.Count) \ 3) '←130104ver0.94 レース数割る３でキャパオーバー行を求める
+            Dim sjRow As Integer = lsR.Count \ 3 '←130104ver0.94 レース数割る３でキャパオーバー行を求める
 
             If dg.Rows.Count > 0 Then
                 dg.Sort(New ColSort(dg.Columns("cSort1"), System.ComponentModel.ListSortDirection.Descending))
