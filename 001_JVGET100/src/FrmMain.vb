@@ -1196,7 +1196,7 @@ Public Class FrmMain
 
                                 Dim Info As String
 
-                                Dim LeaderNum As Integer
+                                Dim Mode As Integer
 
                                 Dim GetDate As String
 
@@ -1211,7 +1211,7 @@ Public Class FrmMain
                                 ' 28 to 35. It has the same layout as Hasso in race_o.
                                 GetDate = Mid(Buff, 12, 4) & "/" & Mid(Buff, 28, 2) & "/" & Mid(Buff, 30, 2) & " " & Mid(Buff, 32, 2) & ":" & Mid(Buff, 34, 2) & ":00"
 
-                                LeaderNum = 0
+                                Mode = 0
 
                                 ' Only JoCd 1 to 10 is processed. O1 records from other venues are
                                 ' read and passed over without any status message.
@@ -1220,11 +1220,11 @@ Public Class FrmMain
                                     ' is no timestamp. Rows are then written with mode 9 and an
                                     ' empty GetDate, and later records check for that mode.
                                     If Val(Mid(Buff, 28, 8)) = 0 Then
-                                        LeaderNum = 9
+                                        Mode = 9
                                         GetDate = ""
 
                                     Else
-                                        LeaderNum = 0
+                                        Mode = 0
                                     End If
 
                                     Sts("更新 " & RecType & RID)
@@ -1283,7 +1283,7 @@ Public Class FrmMain
                                                             ' values, so the two stay in step.
                                                             cmd.CommandText = "update tfodds set todds=" & Val(Mid(Buff, i + 2, 4)).ToString & _
                                                               ",tninki=" & Val(Mid(Buff, i + 2 + 4, 2)).ToString & _
-                                                              ",mode=" & LeaderNum & _
+                                                              ",mode=" & Mode & _
                                                               ",getdate='" & GetDate & _
                                                               "' where rid_u='" & RID & x2 & "'"
                                                             cmd.ExecuteNonQuery()
@@ -1303,7 +1303,7 @@ Public Class FrmMain
                                                                 "'," & RaceNum.ToString & _
                                                                 "," & Val(Mid(Buff, i + 2, 4)).ToString & _
                                                                 "," & Val(Mid(Buff, i + 2 + 4, 2)).ToString & _
-                                                                ",0,0,0," & LeaderNum & _
+                                                                ",0,0,0," & Mode & _
                                                                 ",'" & GetDate & _
                                                               "')"
                                                             cmd.ExecuteNonQuery()
@@ -1338,7 +1338,7 @@ Public Class FrmMain
                                                             cmd.CommandText = "update tfodds set fodds1=" & Val(Mid(Buff, i + 2, 4)).ToString & _
                                                               ",fodds2=" & Val(Mid(Buff, i + 2 + 4, 4)).ToString & _
                                                                ",fninki=" & Val(Mid(Buff, i + 2 + 4 + 4, 2)).ToString & _
-                                                              ",mode=" & LeaderNum & _
+                                                              ",mode=" & Mode & _
                                                               ",getdate='" & GetDate & _
                                                               "' where rid_u='" & RID & x2 & "'"
                                                             cmd.ExecuteNonQuery()
@@ -1351,7 +1351,7 @@ Public Class FrmMain
                                                                 ",0,0," & Val(Mid(Buff, i + 2, 4)).ToString & _
                                                             "," & Val(Mid(Buff, i + 2 + 4, 4)).ToString & _
                                                             "," & Val(Mid(Buff, i + 2 + 4 + 4, 2)).ToString & _
-                                                            "," & LeaderNum & _
+                                                            "," & Mode & _
                                                               ",'" & GetDate & _
                                                               "')"
                                                             cmd.ExecuteNonQuery()
