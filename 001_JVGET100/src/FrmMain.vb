@@ -1027,9 +1027,6 @@ Public Class FrmMain
                             RecType = Mid(Buff, 1, 2)
                             DataNo = Mid(Buff, 3, 1)
 
-                            RecType = Mid(Buff, 1, 2)
-                            DataNo = Mid(Buff, 3, 1)
-
                             Select Case RecType
                                 Case "WH"
                                     WBan = Mid(Buff, 12, 16)
