@@ -735,8 +735,6 @@ Public Class FrmMain
                                 End Select
                             Case "HR"
                                 RID = Mid(Buff, 12, 16)
-                                Dim Weight As String
-                                Weight = ""
                                 RDate = Mid(Buff, 12, 8)
                                 JoCd = Mid(Buff, 20, 2)
                                 SS = Buff
@@ -1191,14 +1189,11 @@ Public Class FrmMain
 
                                 Dim RaceNum As Integer
 
-                                Dim Info As String
-
                                 Dim Mode As Integer
 
                                 Dim GetDate As String
 
                                 RID = Mid(Buff, 12, 16)
-                                Info = ""
 
                                 JoCd = Mid(Buff, 20, 2)
                                 RaceNum = Val(Mid(Buff, 26, 2))
@@ -1920,8 +1915,6 @@ Public Class FrmMain
 
                                     Case "HR"
                                         RID = Mid(Buff, 12, 16)
-                                        Dim Weight As String
-                                        Weight = ""
                                         RDate = Mid(Buff, 12, 8)
                                         JoCd = Mid(Buff, 20, 2)
                                         SS = Buff
