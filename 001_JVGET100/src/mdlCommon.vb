@@ -173,7 +173,7 @@ Module mdlCommon
 
     Public Function Mz(ByVal msg As String) As String
         If msg Is Nothing Then Return ""
-        Return msg.ToString
+        Return msg
     End Function
 
     Public Sub DGClr(ByVal dg As DataGridView)
